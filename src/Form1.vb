@@ -63,6 +63,7 @@ Public Class Form1
             If kl = "GTA: IV" Then
                 GtaViceCityToolStripMenuItem.Checked = False
                 GtaSanAndreasToolStripMenuItem.Checked = False
+                GtaIVToolStripMenuItem.Checked = True
                 ToolStripLabel3.Text = "GTA: IV"
             End If
         Else
@@ -468,6 +469,7 @@ Public Class Form1
             ToolStripLabel2.Text = "Gta VC Running..."
             GtaViceCityToolStripMenuItem.Checked = True
             GtaSanAndreasToolStripMenuItem.Checked = False
+            GtaIVToolStripMenuItem.Checked = False
             ToolStripLabel3.Text = "GTA: VC"
         End If
         Dim SA2() As Process = Process.GetProcessesByName("gta_sa")
@@ -475,6 +477,7 @@ Public Class Form1
             ToolStripLabel2.Text = "Gta SA Running..."
             GtaViceCityToolStripMenuItem.Checked = False
             GtaSanAndreasToolStripMenuItem.Checked = True
+            GtaIVToolStripMenuItem.Checked = False
             ToolStripLabel3.Text = "GTA: SA"
         End If
         Dim IV2() As Process = Process.GetProcessesByName("GTAIV")
@@ -482,6 +485,7 @@ Public Class Form1
             ToolStripLabel2.Text = "Gta IV Running..."
             GtaViceCityToolStripMenuItem.Checked = False
             GtaSanAndreasToolStripMenuItem.Checked = False
+            GtaIVToolStripMenuItem.Checked = True
             ToolStripLabel3.Text = "GTA: IV"
         End If
     End Sub
