@@ -134,7 +134,7 @@ int UnregisterHotKey(void *hwnd, int id)
         keys[i--] = keys[--count];
         found = 1;
     }
-    XFlush(dpy);
+    /* No flush: Timer1_Tick registers again at once, and listen_keys' XPending flushes within 100 ms. */
     XUnlockDisplay(dpy);
     return found;
 }
