@@ -105,11 +105,15 @@ Public Class Form1
                 Else
                     Dim proc As Process
                     ' MessageBox.Show is modal, so each further Kill waits until the box is
-                    ' dismissed. Kill returns before the process has fully exited, and it throws
-                    ' if the process cannot be ended.
+                    ' dismissed. Kill returns before the process has fully exited. A process that has
+                    ' already exited, or cannot be ended, gets an error box and the others go on.
                     For Each proc In SA
-                        proc.Kill()
-                        MessageBox.Show("GTA San Andreas process killed!", "Process killed", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        Try
+                            proc.Kill()
+                            MessageBox.Show("GTA San Andreas process killed!", "Process killed", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        Catch ex As Exception
+                            MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        End Try
                     Next
                 End If
                 ' Kill Gta Vice City
@@ -121,8 +125,12 @@ Public Class Form1
                 Else
                     Dim proc As Process
                     For Each proc In VC
-                        proc.Kill()
-                        MessageBox.Show("GTA Vice City process killed!", "Process killed", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        Try
+                            proc.Kill()
+                            MessageBox.Show("GTA Vice City process killed!", "Process killed", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        Catch ex As Exception
+                            MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        End Try
                     Next
                 End If
                 ' Kill Gta IV
@@ -134,8 +142,12 @@ Public Class Form1
                 Else
                     Dim proc As Process
                     For Each proc In IV
-                        proc.Kill()
-                        MessageBox.Show("GTA IV process killed!", "Process killed", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        Try
+                            proc.Kill()
+                            MessageBox.Show("GTA IV process killed!", "Process killed", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        Catch ex As Exception
+                            MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        End Try
                     Next
                 End If
             End If
