@@ -5,8 +5,7 @@ Public Class Form1
 
 
     ''' <summary>
-    ''' These bit values match the Win32 fsModifiers flags. Timer1_Tick assigns the same numbers as
-    ''' literals: 1, 2 and 4.
+    ''' These bit values match the Win32 fsModifiers flags that Timer1_Tick picks from the combo boxes.
     ''' </summary>
     <Flags()> _
     Enum HotKeyModifiers As Integer
@@ -167,28 +166,28 @@ Public Class Form1
         ' Picking the same modifier twice collapses to one bit, for example ALT + ALT gives 1.
         If ComboBox1.Text = "ALT" Then
             hk1 = 0
-            hk1 = 1
+            hk1 = HotKeyModifiers.MOD_ALT
         End If
         If ComboBox1.Text = "CONTROL" Then
             hk1 = 0
-            hk1 = 2
+            hk1 = HotKeyModifiers.MOD_CONTROL
         End If
         If ComboBox1.Text = "SHIFT" Then
             hk1 = 0
-            hk1 = 4
+            hk1 = HotKeyModifiers.MOD_SHIFT
         End If
 
         If ComboBox2.Text = "ALT" Then
             hk2 = 0
-            hk2 = 1
+            hk2 = HotKeyModifiers.MOD_ALT
         End If
         If ComboBox2.Text = "CONTROL" Then
             hk2 = 0
-            hk2 = 2
+            hk2 = HotKeyModifiers.MOD_CONTROL
         End If
         If ComboBox2.Text = "SHIFT" Then
             hk2 = 0
-            hk2 = 4
+            hk2 = HotKeyModifiers.MOD_SHIFT
         End If
 
         ' Letter keys use their uppercase ASCII codes as virtual-key codes, from A = &H41 through
