@@ -28,38 +28,33 @@ Public Class Form1
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         If IO.File.Exists(My.Application.Info.DirectoryPath & "\SPK_Settings.ini") Then
-            Dim counter As Integer
-            Dim text_Line As IO.TextReader = New IO.StreamReader(My.Application.Info.DirectoryPath & "\SPK_Settings.ini")
-            Dim Reader As New ArrayList
-            While (text_Line.Peek <> -1)
-                Reader.Add(text_Line.ReadLine())
-                counter = counter + 1
+            Dim settingsFile As IO.TextReader = New IO.StreamReader(My.Application.Info.DirectoryPath & "\SPK_Settings.ini")
+            Dim lines As New ArrayList
+            While (settingsFile.Peek <> -1)
+                lines.Add(settingsFile.ReadLine())
             End While
-            text_Line.Close()
-            Dim kl As String = Reader(1)
-            Dim box1 As String = Reader(3)
-            Dim box2 As String = Reader(4)
-            Dim box3 As String = Reader(5)
-            ComboBox1.SelectedItem = box1
-            ComboBox2.SelectedItem = box2
-            ComboBox3.SelectedItem = box3
-            Reader.Clear()
-            If kl = "GTA: 3" Then
+            settingsFile.Close()
+            Dim game As String = lines(1)
+            ComboBox1.SelectedItem = lines(3)
+            ComboBox2.SelectedItem = lines(4)
+            ComboBox3.SelectedItem = lines(5)
+            lines.Clear()
+            If game = "GTA: 3" Then
                 GtaViceCityToolStripMenuItem.Checked = False
                 GtaSanAndreasToolStripMenuItem.Checked = False
                 ToolStripLabel3.Text = "GTA: 3"
             End If
-            If kl = "GTA: VC" Then
+            If game = "GTA: VC" Then
                 GtaViceCityToolStripMenuItem.Checked = True
                 GtaSanAndreasToolStripMenuItem.Checked = False
                 ToolStripLabel3.Text = "GTA: VC"
             End If
-            If kl = "GTA: SA" Then
+            If game = "GTA: SA" Then
                 GtaViceCityToolStripMenuItem.Checked = False
                 GtaSanAndreasToolStripMenuItem.Checked = True
                 ToolStripLabel3.Text = "GTA: SA"
             End If
-            If kl = "GTA: IV" Then
+            If game = "GTA: IV" Then
                 GtaViceCityToolStripMenuItem.Checked = False
                 GtaSanAndreasToolStripMenuItem.Checked = False
                 GtaIVToolStripMenuItem.Checked = True
