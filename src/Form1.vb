@@ -375,11 +375,10 @@ Public Class Form1
         If ComboBox1.Text = "" Or ComboBox2.Text = "" Or ComboBox3.Text = "" Then
             MessageBox.Show("Hotkey(s) missing...", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Else
-            Dim writehk1 As String = ToolStripLabel3.Text.ToString
             ' This builds six lines with no trailing newline, in the order Form1_Load reads by
             ' index. Example: "[GTA]", "GTA: SA", "[KEYS]", "ALT", "CONTROL", "F5".
-            Dim writehk2 As String = "[GTA]" & vbNewLine & writehk1 & vbNewLine & "[KEYS]" & vbNewLine & ComboBox1.Text & vbNewLine & ComboBox2.Text & vbNewLine & ComboBox3.Text
-            IO.File.WriteAllText(My.Application.Info.DirectoryPath & "\SPK_Settings.ini", writehk2)
+            Dim settings As String = "[GTA]" & vbNewLine & ToolStripLabel3.Text & vbNewLine & "[KEYS]" & vbNewLine & ComboBox1.Text & vbNewLine & ComboBox2.Text & vbNewLine & ComboBox3.Text
+            IO.File.WriteAllText(My.Application.Info.DirectoryPath & "\SPK_Settings.ini", settings)
         End If
     End Sub
 
