@@ -82,12 +82,10 @@ Public Class Form1
         ' Base processing runs first. WM_HOTKEY carries the registered id in WParam.
         MyBase.WndProc(m)
         If m.Msg = WM_HOTKEY Then
-            Dim value As Integer = m.WParam.ToInt32()
-
             ' 1020 is the id used by every RegisterHotKey and UnregisterHotKey call here, so all
             ' of them must change together. GetProcessesByName takes the executable name without
             ' ".exe". All three games are checked on each press, not just the selected one.
-            If value = 1020 Then
+            If m.WParam.ToInt32() = 1020 Then
                 ' Kill Gta San Andreas
                 Dim SA() As Process = Process.GetProcessesByName("gta_sa")
                 ' The "not running" box only appears for the game checked in the menu, so other
