@@ -1,5 +1,5 @@
 ''' <summary>
-''' One test a job of ../shared/JOBS.md, through Form1's default instance as My.Application shows it.
+''' One test for each thing the program does, through Form1's default instance as My.Application shows it.
 ''' Runs under X (Xvfb) with xdotool, MONO_IOMAP=all and the user32 stand-in beside the exe.
 ''' </summary>
 Public Class Form1Tests
